@@ -560,6 +560,7 @@ L0:
 		Try
 			ReDim KeyArray(nkey * 5)
 			FileNumber = FreeFile()
+			FileName = path
 			If Dir(path, FileAttribute.Hidden Or FileAttribute.ReadOnly Or FileAttribute.System Or FileAttribute.Directory) <> "" Then
 				If GetAttr(path) And (FileAttribute.Hidden Or FileAttribute.ReadOnly Or FileAttribute.System Or FileAttribute.Directory) Then
 					context = "ファイル： " + path + vbLf + vbLf + _
@@ -701,7 +702,7 @@ L0:
 	End Sub
 
 	Public Sub gKill()
-		FileClose(FileNumber)
+		TobFs.Close()
 		Kill(FileName)
 		MyIndex = Nothing
 		LastIndex = 0
@@ -711,8 +712,8 @@ L0:
 		If remv = 1 Then
 			Kill(fname)
 		End If
+		TobFs.Flush()
 		FileCopy(FileName, fname)
-		FileOpen(FileNumber, FileName, OpenMode.Binary, OpenAccess.ReadWrite)
 	End Sub
 
 	Public Sub gAdd(ByRef MyEntry As TerminologyItem_A)

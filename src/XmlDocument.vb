@@ -221,7 +221,7 @@ Public Class XmlDocument
     Public Sub gWriteSourceFile(ByVal items As ArrayList, ByVal fname As String, ByVal prg As ToolStripProgressBar)
 
         '文字列
-        Dim DateWritten As String = CStr(Year(Today)) & "/" & CStr(Month(Today)) & "/" & CStr(Day(Today))
+        Dim DateWritten As String = CStr(Year(Today)) & "/" & CStr(Month(Today)) & "/" & CStr(DateAndTime.Day(Today))
 
         ' Lets the form repaint before the write, which then runs on the UI thread until it is
         ' done.

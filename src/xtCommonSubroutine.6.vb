@@ -320,7 +320,7 @@ happy2:
         Dim dt As Date = DateAdd(DateInterval.Second, t, dt1)
 
         Do While Now < dt
-            Application.DoEvents()
+            System.Windows.Forms.Application.DoEvents()
         Loop
 
     End Sub
