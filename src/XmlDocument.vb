@@ -275,9 +275,8 @@ Public Class XmlDocument
         xtr = New XmlTextReader(filename)
 
         xvr = New XmlValidatingReader(xtr)
-        ' Schemas come only from xsc. With no resolver, schemaLocation hints and other external
-        ' references in the file are not loaded.
-        xvr.XmlResolver = Nothing
+        ' The reader keeps its default resolver: with none, the validator loads no schema at all,
+        ' not even those of xsc, and reports every element as unknown.
         xvr.ValidationType = ValidationType.Schema
 
         xvr.Schemas.Add(xsc)
@@ -505,7 +504,7 @@ Public Class XmlDocument
                     Case XmlNodeType.EndElement
 
                         If xtr.NamespaceURI = NamespaceRoot And xtr.Name = Prefix & ElementRoot Then
-                            Exit Function
+                            Exit While
                         End If
 
                     Case XmlNodeType.XmlDeclaration
@@ -589,7 +588,7 @@ Public Class XmlDocument
                     Case XmlNodeType.EndElement
 
                         If xtr.NamespaceURI = NamespaceRoot And xtr.Name = Prefix & ElementRoot Then
-                            Exit Function
+                            Exit While
                         End If
 
                     Case XmlNodeType.XmlDeclaration
