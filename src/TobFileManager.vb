@@ -396,7 +396,7 @@ Public Class TobFileManager
 		m_Open = False
 		m_Status = 0
 		m_Path = path
-		FileName = "(" & cExtractFileName(m_Path) & ")"
+		FileName = m_Path
 		FileNumber = FreeFile()
 		If Dir(m_Path, FileAttribute.Normal) = "" Then
 			m_Status = 1
@@ -426,6 +426,7 @@ Public Class TobFileManager
 			m_tobtype = "?"
 		End If
 		If InStr(1, "A", m_tobtype) <= 0 Then
+			TobFs.Close()
 			m_Status = 2
 			Return m_Status
 		Else
@@ -435,6 +436,7 @@ Public Class TobFileManager
 				m_termtype = "?"
 			End If
 			If InStr(1, "a", m_termtype) <= 0 Then
+				TobFs.Close()
 				m_Status = 3
 				Return m_Status
 			End If
@@ -532,6 +534,7 @@ Public Class TobFileManager
 
 		' Error Check
 L0:
+		If TobFs IsNot Nothing Then TobFs.Close()
 		If Err.Number = 75 Then ' path not found
 			m_Status = 5
 		Else
@@ -745,7 +748,7 @@ L0:
 		If key > LastIndex Then
 			Return Nothing
 		End If
-		TobFs.Seek(MyIndex(key), SeekOrigin.Begin)
+		TobFs.Seek(Math.Abs(MyIndex(key)), SeekOrigin.Begin)
 		Return TobReader.ReadTerm
 	End Function
 
@@ -1219,6 +1222,7 @@ L0:
 			End If
 
 		Next
+		Return -1
 	End Function
 
 	'  gListPosition returns distance between start position in which letter of the
@@ -1565,7 +1569,7 @@ L0:
 		If idx > LastIndex Then
 			Return ""
 		End If
-		TobFs.Seek(MyIndex(idx), SeekOrigin.Begin)
+		TobFs.Seek(Math.Abs(MyIndex(idx)), SeekOrigin.Begin)
 		ept = TobReader.ReadTerm
 		Return ept.Eword
 	End Function

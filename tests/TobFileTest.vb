@@ -206,6 +206,7 @@ Public Class TobFileTest
         Assert.Equal(top + 3, keys.Bottom)
         Assert.Equal(top + 1, tob.gAdvanceWithinRange(top, "data b", "data c"))
         Assert.Equal(-1, tob.gAdvanceWithinRange(top, "cat", "cow"))
+        Assert.Equal(-1, tob.gAdvanceWithinRange(top, "zebra", "zoo"))
         Dim rng As Range = tob.gGetRangeAlphabet("Java")
         Assert.Equal("java", tob.gReffByIndex(rng.Top).Eword.ToLower())
         tob.gRelease()
@@ -224,13 +225,23 @@ Public Class TobFileTest
         tob.gKill()
         Assert.False(File.Exists(p))
 
-        ' A removed entry is marked in the index, so it can no longer be read.
+        ' An opened TOB is copied and deleted by its own path.
+        Dim opened As String = WriteSampleTob("kill.tob")
+        tob = New TobFileManager
+        Assert.Equal(0, tob.gOpenOld(opened))
+        tob.gCopy(copy, 1)
+        tob.gKill()
+        Assert.False(File.Exists(opened))
+        Assert.Equal(0, tob.gOpenOld(copy))
+        tob.gRelease()
+
+        ' A removed entry is marked in the index and can still be read.
         tob = New TobFileManager
         Assert.Equal(0, tob.gOpenNew(p, 5))
         tob.gAdd(NewEntry("apple", "りんご", cstNoun))
         tob.gAdd(NewEntry("banana", "バナナ", cstNoun))
         tob.gRemove(1)
-        Assert.ThrowsAny(Of Exception)(Function() tob.gItem(1))
+        Assert.Equal("banana", tob.gItem(1).Eword)
         tob.gClose()
         tob = New TobFileManager
         Assert.Equal(0, tob.gOpenOld(p))
