@@ -269,6 +269,7 @@ Public Class XmlDocument
         ' This is cleared by sValidationCallBack or by the Catch, and Finally picks the summary
         ' message from it.
         m_success = True
+        TermWarehouse = 0 : Term = 0
 
         Console.WriteLine()
         Console.WriteLine("Validating XML file {0}...", filename.ToString())
@@ -599,6 +600,7 @@ Public Class XmlDocument
         Catch xmlEx
             MsgBox("XML文書の解析でエラーが発見されました。" & ControlChars.Cr & ControlChars.Cr _
                    & xmlEx.Message)
+            Status = -1
 
         Finally
             xtr.Close()
@@ -727,7 +729,7 @@ Public Class XmlDocument
 
                                     'エラーメッセージ等の表示
 
-                                    If TobName Is Nothing Then
+                                    If Name Is Nothing Then
                                         Throw New Exception("TOB名が指定されていないレコードがあります。")
                                     End If
 
@@ -1077,9 +1079,9 @@ Public Class XmlDocument
                             End If
 
                         Case ElementClass
-                            xtr.Read()
                             If xtr.IsEmptyElement Then
                             Else
+                                xtr.Read()
                                 If ingredient(11) = "" Then
                                     ingredient(11) = xtr.Value
                                 Else
@@ -1283,9 +1285,9 @@ Public Class XmlDocument
                             End If
 
                         Case ElementClass
-                            xtr.Read()
                             If xtr.IsEmptyElement Then
                             Else
+                                xtr.Read()
                                 If ingredient(11) = "" Then
                                     ingredient(11) = xtr.Value
                                 Else

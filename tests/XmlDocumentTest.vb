@@ -84,6 +84,24 @@ Public Class XmlDocumentTest
         tob.gRelease()
     End Sub
 
+    <Fact>
+    Public Sub EmptyClassKeepsTheEntry()
+        ' A class field with a trailing separator is written with an empty 分類 element.
+        Dim item As TerminologyItem_A = NewEntry("apple", "りんご", cstNoun)
+        item.TermClass = "果物|"
+        Dim p As String = TempPath("emptyclass.xml")
+        Dim doc As New XmlDocument
+        doc.gWriteSourceFile(New ArrayList({item}), p, New ToolStripProgressBar)
+        Dim keeper As New GlossaryKeeper
+        Assert.Equal(1, doc.gReadSourceFile(keeper, 0, p, New ToolStripProgressBar))
+        Assert.Equal("果物", keeper.Entries(0).TermClass)
+        Dim tob As New TobFileManager
+        Assert.Equal(0, tob.gOpenNew(TempPath("emptyclass.tob"), 5))
+        Assert.Equal(1, doc.gReadSourceFile_II(tob, p, New ToolStripProgressBar))
+        Assert.Equal("果物", tob.gItem(0).TermClass)
+        tob.gClose()
+    End Sub
+
     Private Shared Function Schemas() As Xml.Schema.XmlSchemaCollection
         Dim xsc As New Xml.Schema.XmlSchemaCollection
         xsc.Add(Nothing, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, SchemasTermWarehouse))
