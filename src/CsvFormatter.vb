@@ -150,7 +150,7 @@ Public Class CsvFormatter
             ' LastElement stays 0 when every element is empty. A whitespace-only element counts as
             ' non-empty but packs to "".
             If strin(i) <> "" Then LastElement = i  '//最後のnon-nullのelementのindexを記録
-            strout = strout & sMakeCsvElement(strin(i), OpQuote) & LimDlm
+            strout = strout & sMakeCsvElement(strin(i), OpQuote, LimDlm) & LimDlm
         Next
 
         ' Cuts the trailing delimiters left by empty tail elements. For {"a","b","",""}, strout is
@@ -161,7 +161,7 @@ Public Class CsvFormatter
     '/////////////////////////////////////////////////////////////
     '処理名  : CSV要素を作成する
     '/////////////////////////////////////////////////////////////
-    Private Function sMakeCsvElement(ByRef OriginalElement As String, ByRef quote As Char) As String
+    Private Function sMakeCsvElement(ByRef OriginalElement As String, ByRef quote As Char, ByRef delimiter As Char) As String
         Dim CsvBlank As Boolean, i As Integer, NewElement As String = ""
 
         '//ブランクをカットし文字列を1文字ずつ処理する
@@ -171,9 +171,9 @@ Public Class CsvFormatter
         For i = 0 To strTemp.Length - 1
             strpiece = CStr(strTemp.Chars(i))
 
-            ' Only a double quote, an apostrophe, a comma or a tab causes the element to be
-            ' wrapped in quotes.
-            If strpiece = """" Or strpiece = "'" Or strpiece = "," Or strpiece = vbTab Then
+            ' A double quote, an apostrophe, a comma, a tab, or the quote or delimiter character in
+            ' use causes the element to be wrapped in quotes.
+            If strpiece = """" Or strpiece = "'" Or strpiece = "," Or strpiece = vbTab Or strpiece = CStr(quote) Or strpiece = CStr(delimiter) Then
                 CsvBlank = True
             End If
 

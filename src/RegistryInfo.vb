@@ -94,6 +94,7 @@ Public Class RegistryInfo
         ' The value must already be stored. GetValue returns Nothing for a missing name, and
         ' ToString on it throws.
         uname = hKey.GetValue(RegUserName).ToString()
+        hKey.Close()
         Return uname
     End Function
 

@@ -285,8 +285,8 @@ Public Class Source
             Case ControlChars.Tab
                 i = 1
             Case ControlChars.Cr, ControlChars.Lf
-                ' A line feed or return followed by a return takes up both characters.
-                If ch2 = ControlChars.Cr Then
+                ' A return followed by a line feed takes up both characters.
+                If ch1 = ControlChars.Cr AndAlso ch2 = ControlChars.Lf Then
                     i = 2
                 Else
                     i = 1

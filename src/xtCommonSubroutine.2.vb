@@ -623,9 +623,9 @@ xcSetChecked_Exit:
         Dim cString As String
 
         ' st1 must not be empty, because InStr finds an empty string at any start position and the
-        ' loop would keep inserting st2 without end. The first search uses st1 in lower case and
-        ' later searches use it as given, all with binary comparison.
-        n = InStr(1, ss, st1.ToLower(), CompareMethod.Binary)
+        ' loop would keep inserting st2 without end. Every search uses st1 as given, with binary
+        ' comparison.
+        n = InStr(1, ss, st1, CompareMethod.Binary)
 
         Do While n
             cString = VB.Left(ss, n - 1)
@@ -649,15 +649,14 @@ xcSetChecked_Exit:
     ' **
     Public Shared Function GetUrlChar(ByVal c As Char) As String
 
-        Dim uc As Short
+        Dim uc As Integer
         Dim hex As String
         Dim escchar As String
 
-        ' Convert.ToInt16 throws OverflowException for a character above &H7FFF.
-        uc = Convert.ToInt16(c)
-        ' X2 pads to at least two hex digits but never cuts longer values. "(" gives "%28" and "あ"
-        ' gives "%3042", which is the UTF-16 code unit, not UTF-8 bytes.
-        hex = String.Format("{0:X2}", uc)
+        uc = Convert.ToInt32(c)
+        ' Each UTF-8 byte becomes two hex digits, joined by "%": "(" gives "%28" and "あ" gives
+        ' "%E3%81%82".
+        hex = BitConverter.ToString(System.Text.Encoding.UTF8.GetBytes(c)).Replace("-", "%")
         escchar = "._\/~%-+&#?!=@"
 
         If (uc >= &H30 AndAlso uc <= &H39) OrElse

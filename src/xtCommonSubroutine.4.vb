@@ -213,7 +213,7 @@ Partial Public Class xtCommonSubroutine
                 Select Case wd
                     Case Is = "inlay", "inlaid" : pr = "inlay" : ps = "inlaid" : pp = "inlaid" : cIrregularVerb = 4
                     Case Is = "inset" : pr = "inset" : ps = "inset" : pp = "inset" : cIrregularVerb = 5
-                    Case Is = "is" : pr = "is" : ps = "was" : pp = "been" : cIrregularVerb = 0
+                    Case Is = "is" : pr = "be" : ps = "was" : pp = "been" : cIrregularVerb = 0
                 End Select
 
 

@@ -406,7 +406,7 @@ happy2:
                 End If
 
             Case ControlChars.Cr, ControlChars.Lf
-                If ch2 = ControlChars.Cr Then
+                If ch1 = ControlChars.Cr AndAlso ch2 = ControlChars.Lf Then
                     Return 2
                 Else
                     Return 1
@@ -451,7 +451,7 @@ happy2:
             Case "＼"c : Return "\"c
             Case "｜"c : Return "|"c
             Case "‘"c : Return "'"c
-            Case "’"c : Return """"c
+            Case "’"c : Return "'"c
             Case """"c : Return """"c
             Case """"c : Return """"c ' 以下JIS漢字
             Case "（"c : Return "("c

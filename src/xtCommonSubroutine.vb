@@ -448,7 +448,7 @@ exitProcess:
                     End If
                     If Not part = "" Then
                         If IncludeAll OrElse opt.ListingPart = 1 Then
-                            .PartMarking.StartPos = line.Length                  '--- part marking start position
+                            .PartMarking.StartPos = line.Length + 1              '--- part marking start position
                             .PartMarking.TagLength = part.Length
                             line = line & "【" & part & "】"
                         End If

@@ -40,7 +40,7 @@ Public Class EntryTextTest
         tbl(2).PartSeq = 12 : tbl(2).OriginalEntry = NewEntry("run", "運行", cstNoun)
         cEditLineBlock(tbl, New TermEditListOption, True)
         Assert.Equal({"run  【動詞】", "  ①  走る", "    ◎レベル **", "    【語尾変化】 ran run running runs", "    【登録訳語集】　辞書A"}, tbl(0).Lines)
-        Assert.Equal(5, tbl(0).PartMarking.StartPos)
+        Assert.Equal(6, tbl(0).PartMarking.StartPos)
         Assert.Equal({"  ②  走ること", "    【登録訳語集】　複数"}, tbl(1).Lines)
         Assert.Equal({"  ⑩  運行"}, tbl(2).Lines)
         cEditLineBlock(tbl, New TermEditListOption, False)

@@ -38,6 +38,8 @@ Public Class HelperTest
         Assert.Equal({"a", "b,c", "say ""hi""", "x" & vbLf & "y"}, csv.gUnpack(line))
         Assert.Equal({"a", Nothing, "b"}, csv.gUnpack("a,,b"))
         Assert.Equal({"a", "b"}, csv.gUnpack("'a';b", ";", "'"))
+        ' Elements holding the delimiter or quote in use are quoted, so they come back whole.
+        Assert.Equal({"x;y", "p|q"}, csv.gUnpack(csv.gPack({"x;y", "p|q"}, ";"c, "|"c), ";", "|"))
         Assert.Equal("x-y-", csv.sReplaceChr("x--y--", "--", "-"))
     End Sub
 
@@ -46,6 +48,7 @@ Public Class HelperTest
         Assert.Equal("a | b | c", cFormat("a、 b,,c", "Y"))
         Assert.Equal("a、b c", cFormat("a、b  c", "N"))
         Assert.Equal("a--b", cReplaceChr("axb", "x", "--"))
+        Assert.Equal("a-b-", cReplaceChr("aXbX", "X", "-"))
         Assert.Equal("coop", cCutOut("co-op", "-"))
         Assert.Equal("-", cCutOut("--", "-"))
         Assert.Equal("data", cTopWord("data base"))
@@ -55,7 +58,7 @@ Public Class HelperTest
         Assert.Equal(2, cReplaceTab(s))
         Assert.Equal("a→b→", s)
         Assert.Equal(2, cCountCR("a" & vbCrLf & "b" & vbCr & "c" & vbLf))
-        Assert.Equal("a_%28%3042", GetUrlChar("a"c) & GetUrlChar(" "c) & GetUrlChar("("c) & GetUrlChar("あ"c))
+        Assert.Equal("a_%28%E3%81%82%E8%AA%9E", GetUrlChar("a"c) & GetUrlChar(" "c) & GetUrlChar("("c) & GetUrlChar("あ"c) & GetUrlChar("語"c))
         Assert.True(cCharsInURL("/"c))
         Assert.False(cCharsInURL("<"c))
         Dim tbl As String() = {"abc"}

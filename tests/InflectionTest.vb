@@ -68,6 +68,7 @@ Public Class InflectionTest
         Assert.Equal("4:dog :dog ", Stem("dog"))
         Assert.Equal("3:beg:begun", Stem("began", True))
         Assert.Equal("3:go :goz", Stem("went", True))
+        Assert.Equal("3:be :bez", Stem("is", True))
 
         Assert.True(cIsNoFlectionWord("About"))
         Assert.False(cIsNoFlectionWord("apple"))

@@ -16,6 +16,7 @@ Public Class SourceTest
         Assert.Equal({"Tom|'s", "dog| ", "ran|.", "It| ", "cost| ", "3.14| ", "dollars|;", "A.| ", "Smith| ", "paid|."},
                      Walk("Tom's dog ran. It cost 3.14 dollars; A. Smith paid."))
         Assert.Equal({"apple|（", "fruit|）", "東京|「", "x|」"}, Walk("apple（fruit）東京「x」"))
+        Assert.Equal({"CPU|’", "data|"}, Walk("CPU’s data"))
         Assert.Equal(","c, cKanji_Term("、"c))
         Assert.Equal("a"c, cKanji_Term("a"c))
     End Sub
