@@ -1,6 +1,3 @@
-#If Not Config_bycsc Then
-#End If
-
 Partial Public Class xtCommonSubroutine
     Public Shared Function cVerbException(ByVal wd As String) As Boolean
 
@@ -173,5 +170,3 @@ Partial Public Class xtCommonSubroutine
         End Select
     End Function
 End Class
-#If Not Config_bycsc Then
-#End If

@@ -3,8 +3,6 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Partial Public Class xtCommonSubroutine
 
-    Private Shared e As Integer
-
     ' ******************************************************************************************************************
     ' ** 名称 : cFormat
     ' **
