@@ -411,7 +411,7 @@ Public Class TobFileManager
 
 
 		'check label ID
-		If MyLabelHD0.ID <> ";;telriNia/TOB/" Then
+		If MyLabelHD0.ID <> TobLabelHDR0 Then
 			TobFs.Close()
 			m_Status = 4
 			Return m_Status
@@ -425,7 +425,7 @@ Public Class TobFileManager
 		Else
 			m_tobtype = "?"
 		End If
-		If InStr(1, "A", m_tobtype) <= 0 Then
+		If InStr(1, TobFormatAcceptable, m_tobtype) <= 0 Then
 			TobFs.Close()
 			m_Status = 2
 			Return m_Status
@@ -435,7 +435,7 @@ Public Class TobFileManager
 			Else
 				m_termtype = "?"
 			End If
-			If InStr(1, "a", m_termtype) <= 0 Then
+			If InStr(1, TwhFormatAcceptable, m_termtype) <= 0 Then
 				TobFs.Close()
 				m_Status = 3
 				Return m_Status
@@ -679,11 +679,11 @@ L0:
 			KeyArray = Nothing
 
 			'===================written Item information to Label 1,2
-			MyLabelHD1.ID = ";;telriNia/HD1/"
+			MyLabelHD1.ID = TobLabelHDR1
 			MyLabelHD0.AddressHD1 = TobFs.Position
 			TobWriter.Write(MyLabelHD1)
 
-			MyLabelHD2.ID = ";;telriNia/HD2/"
+			MyLabelHD2.ID = TobLabelHDR2
 			MyLabelHD0.AddressHD2 = TobFs.Position
 			TobWriter.Write(MyLabelHD2)
 
@@ -1310,7 +1310,7 @@ L0:
 
 		dt = Year(Today) & "/" & Month(Today) & "/" & Day(Today)
 		With MyLabelHD0
-			.ID = ";;telriNia/TOB/"
+			.ID = TobLabelHDR0
 			.DateWritten = dt
 			' Corresponding to cGLSMK Property,set "True" for password value.
 			.GLSMK = sGenPassword(1, m_Products, dt)

@@ -199,7 +199,7 @@ exitProcess:
         Dim level As String
         Dim Jword As String
         Dim MyBuf As StringBuilder = New StringBuilder(400)
-        Dim spc As String = "      "
+        Dim spc As String = cstHeadSpace
         If MyEntry Is Nothing Then Return ""
         '--- 略語の設定
         If Not MyEntry.Abbreviation = "" Then
@@ -290,7 +290,7 @@ exitProcess:
             buf2 = "  "
         Else
             spc = vbCr
-            buf2 = "      "
+            buf2 = cstHeadSpace
         End If
 
         With MyEntry
@@ -311,7 +311,7 @@ exitProcess:
             If Not .Jword = "" AndAlso (IncludeAll OrElse opt.ListingJword = 1) Then
                 buf = cPadSpace(.Jword, buf2.Length)
                 If opt.EditJword = 1 Then
-                    buf = cChangeConcatenation(buf, "      ".Length)
+                    buf = cChangeConcatenation(buf, cstHeadSpace.Length)
                 End If
                 If opt.EditItems = 0 Then
                     buf = buf.Replace(vbCr, "")
@@ -581,11 +581,11 @@ exitProcess:
 
         If MyEntry Is Nothing Then Return ""
         spc = vbCr
-        indent = "      "
+        indent = cstHeadSpace
 
         With MyEntry
             '--- 訳語
-            Jword = cChangeConcatenation(MyEntry.Jword, "      ".Length)
+            Jword = cChangeConcatenation(MyEntry.Jword, cstHeadSpace.Length)
             ' With a single meaning (seq 1 of 1), the result is one line "ABBR   Eword (Jword)".
             ' Otherwise seq 1 first emits the abbreviation on its own line, and every meaning
             ' follows as "    (n) Eword".
