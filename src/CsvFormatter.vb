@@ -1,12 +1,11 @@
 Public Class CsvFormatter
-    Private Const MaxTabs As Short = 1000  '//Standard max num of tabstops is 50 but it can be increased to as much as 1000
 
     '/////////////////////////////////////////////////////////////
     '処理名  : CSV　Unpack
     '/////////////////////////////////////////////////////////////
     Public Function gUnpack(ByVal ins As String, Optional ByVal delimiter As String = "", Optional ByVal quotation As String = "") As Array
         Dim strpiece As String
-        Dim N As Integer, i As Integer, nPieces As Integer
+        Dim i As Integer, nPieces As Integer
         Dim delimier_char As Char
         Dim quotation_char As Char
         Dim strConverted As String

@@ -388,8 +388,6 @@ Public Class TobFileManager
 	' Open file, set property values
 	Public Function gOpenOld(ByVal path As String) As Integer
 		Dim idx As Integer
-		Dim og As Object
-		Dim ky As Object
 
 
 		On Error GoTo L0
@@ -490,8 +488,7 @@ Public Class TobFileManager
 		ReDim Preserve MyIndex(MyLabelHD0.NumberOfEntries)
 		TobFs.Seek(MyLabelHD0.IndexAddress, SeekOrigin.Begin)
 		For idx = 0 To MyLabelHD0.NumberOfEntries - 1
-			og = TobReader.ReadInt32
-			MyIndex(idx) = og
+			MyIndex(idx) = TobReader.ReadInt32
 		Next idx
 
 		' Key Table
@@ -505,8 +502,7 @@ Public Class TobFileManager
 		ReDim Preserve IndexPointer(MyLabelHD0.NumKeyTable)
 		TobFs.Seek(MyLabelHD0.IndexPointerAddress, SeekOrigin.Begin)
 		For idx = 0 To MyLabelHD0.NumKeyTable - 1
-			ky = TobReader.ReadInt32
-			IndexPointer(idx) = ky
+			IndexPointer(idx) = TobReader.ReadInt32
 		Next idx
 
 		' Alphabet Index
@@ -787,7 +783,7 @@ L0:
 		Dim keyword As String = ""
 		Dim EnT As TerminologyItem_A
 		Dim leng2 As Integer
-		Dim mhj3 As Integer
+		Dim termChar As Integer
 		Dim flg1 As Boolean = False
 		Dim abbrFlg As Boolean
 		Dim bStartPos = src.StartPos
@@ -824,7 +820,7 @@ L0:
 		For idx1 = idx2 To LastKeyTable
 			prevstr = KeyTable(idx1)
 			nletter = prevstr.Length
-			keyword = src.gGetString(src.StartPos, nletter, cr, mhj3, "-")
+			keyword = src.gGetString(src.StartPos, nletter, cr, termChar, "-")
 			kw = LCase$(keyword)
 			mtj = StrComp(kw, prevstr, vbTextCompare)
 			If mtj = -1 Then
@@ -839,7 +835,7 @@ L0:
 						idx4 = -1
 					End If
 				End If
-			ElseIf mtj = 0 And mhj3 <> 0 Then            ' 2000.9.29 
+			ElseIf mtj = 0 And termChar <> 0 Then            ' 2000.9.29 
 				EnT = gItem(IndexPointer(idx1))
 				sword = cCutOut(EnT.Eword, "-")
 				sword = cCutOut(sword, """")
@@ -913,7 +909,7 @@ L0:
 
 		Dim i, TempIdxAry As Integer
 		Dim mx As Integer
-		Dim kix2 As Integer
+		Dim keyIdx As Integer
 		Dim lx2 As Integer
 		Dim nMatchedWord, nMatchedChar As Integer
 		Dim Prc As Integer
@@ -940,12 +936,12 @@ L0:
 			If examtable(TempIdxAry) = "" Then
 				Continue For
 			End If
-			kix2 = gSearchStart(examtable(TempIdxAry), 0)
-			If kix2 < 0 Then
+			keyIdx = gSearchStart(examtable(TempIdxAry), 0)
+			If keyIdx < 0 Then
 				Continue For
 			End If
 
-			For i = kix2 To LastKeyTable
+			For i = keyIdx To LastKeyTable
 				prevstr = KeyTable(i)
 				wtb = sTrsMakeWordTable(prevstr)
 				If StrComp(wtb(0).Flection(0), examtable(TempIdxAry), vbTextCompare) > 0 Then
@@ -1084,30 +1080,30 @@ L0:
 	''' Array of flection word
 	''' </returns>
 	Public Function gGetFlection(ByVal wd As String) As String()
-		Dim flagetbl() As String = Nothing
+		Dim flectionTbl() As String = Nothing
 		Dim workEntry As TerminologyItem_A
 		Dim i As Integer
 
-		cSaveWord(wd, flagetbl)
-		Dim kixx = gSearchStart(wd, 0)
-		If kixx >= 0 Then
-			For i = kixx To LastKeyTable
+		cSaveWord(wd, flectionTbl)
+		Dim keyIdx = gSearchStart(wd, 0)
+		If keyIdx >= 0 Then
+			For i = keyIdx To LastKeyTable
 				workEntry = gItem(IndexPointer(i))
-				If (Not IsNothing(flagetbl) AndAlso sCheckEntry(workEntry, flagetbl)) OrElse workEntry.Eword.Split.Length > 1 Then
+				If (Not IsNothing(flectionTbl) AndAlso sCheckEntry(workEntry, flectionTbl)) OrElse workEntry.Eword.Split.Length > 1 Then
 					Exit For
 				Else
-					cSaveWord(workEntry.Eword, flagetbl)
-					cSaveWord(workEntry.Flection1, flagetbl)
-					cSaveWord(workEntry.Flection2, flagetbl)
-					cSaveWord(workEntry.Flection3, flagetbl)
-					cSaveWord(workEntry.Flection4, flagetbl)
+					cSaveWord(workEntry.Eword, flectionTbl)
+					cSaveWord(workEntry.Flection1, flectionTbl)
+					cSaveWord(workEntry.Flection2, flectionTbl)
+					cSaveWord(workEntry.Flection3, flectionTbl)
+					cSaveWord(workEntry.Flection4, flectionTbl)
 					If workEntry.Abbreviation <> "" Then
-						cSaveWord(workEntry.Abbreviation, flagetbl)
+						cSaveWord(workEntry.Abbreviation, flectionTbl)
 					End If
 				End If
 			Next
 		End If
-		Return flagetbl
+		Return flectionTbl
 	End Function
 
 	''' <summary>
@@ -1179,17 +1175,17 @@ L0:
 	Public Function gFindTop(ByVal txt As String) As Integer
 		Dim alpano As Integer
 		Dim stpos As Integer
-		Dim yupos As Integer
-		Dim EczTb As String
+		Dim pos As Integer
+		Dim entryEword As String
 		alpano = Asc(LCase(Left(LCase(txt), 1))) - 96
 		If alpano < 0 Then alpano = 0
 		stpos = Me.tobListStart(alpano * 2)
 		If stpos = -1 Then stpos = 0
-		For yupos = stpos To nEntry - 1
-			EczTb = sReadEword(yupos)
-			If StrComp(txt, EczTb, vbTextCompare) <= 0 Then Exit For
-		Next yupos
-		Return yupos
+		For pos = stpos To nEntry - 1
+			entryEword = sReadEword(pos)
+			If StrComp(txt, entryEword, vbTextCompare) <= 0 Then Exit For
+		Next pos
+		Return pos
 	End Function
 
 	Public Function gGetKeyRange(ByVal txt As String) As Range

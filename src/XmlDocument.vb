@@ -453,7 +453,6 @@ Public Class XmlDocument
         Dim Prefix As String = ""
 
         Dim Status As Integer
-        Dim DepoList(13) As String
         Dim ErrMess As SystemException = New SystemException
         Dim ErrorMessage As String = ""
 
@@ -463,7 +462,7 @@ Public Class XmlDocument
         xtr.XmlResolver = Nothing
         m_Path = fname
 
-        Dim firstcomment, schemaComment As Boolean
+        Dim firstcomment As Boolean
         Dim lp As Integer
         firstcomment = True
         xtr.Namespaces = True
@@ -543,7 +542,6 @@ Public Class XmlDocument
         Dim Prefix As String = ""
 
         Dim Status As Integer
-        Dim Depo(13) As String
         Dim ErrMess As SystemException = New SystemException
         Dim ErrorMessage As String = ""
 
@@ -551,7 +549,7 @@ Public Class XmlDocument
         Dim xtr As XmlTextReader = New XmlTextReader(fname)
         xtr.XmlResolver = Nothing
 
-        Dim firstcomment, schemaComment As Boolean
+        Dim firstcomment As Boolean
         Dim lp As Integer
         firstcomment = True
         xtr.Namespaces = True
@@ -691,9 +689,8 @@ Public Class XmlDocument
         ' gWriteProjectFile takes, or Nothing when there is none. Absent attributes become empty
         ' fields, so each record has five fields. Records read before an XML error are still
         ' returned.
-        Dim i, rl As Integer
-        Dim rp As String
-        Dim Name, SystemName, Location, Status, TObServer, Transparent, FileMode, FlectionSource As String
+        Dim i As Integer
+        Dim Name, Location, Status, Transparent, FlectionSource As String
         Dim okflag As Boolean
         Dim rec As String
         Dim record() As String = Nothing
@@ -778,8 +775,6 @@ Public Class XmlDocument
     ''' local name only. It throws if the end tag is never found.
     ''' </summary>
     Private Sub sInHead_A(ByVal xtr As XmlReader)
-        Dim ln As Object
-
         ' All header fields are cleared first so nothing from an earlier glossary remains.
         ' Repeatable fields are joined with " | ", while single-value fields keep the last value
         ' read.
@@ -1365,7 +1360,7 @@ Public Class XmlDocument
 
         Dim i As Integer, j As Integer
         Dim record As TerminologyItem_A
-        Dim isscou As String()
+        Dim pieces As String()
 
         ' The range is 1 to Count+2 and Value is set to i+1, so it runs from 1 to Count and never
         ' exceeds the maximum. For example, 10 entries give a maximum of 12 and a last value of
@@ -1398,11 +1393,11 @@ Public Class XmlDocument
                 ' Translations are split at "|" or CR, and sources and classes below only at "|".
                 ' Each trimmed piece is written as its own element, and the reader joins them
                 ' again with " | ".
-                Dim tsscou As String() = Split(record.Jword.Replace(vbCr, "|"), "|")
-                For j = 0 To tsscou.Length - 1
-                    xtw.WriteElementString(ElementJword, Trim(tsscou(j)))
+                Dim translations As String() = Split(record.Jword.Replace(vbCr, "|"), "|")
+                For j = 0 To translations.Length - 1
+                    xtw.WriteElementString(ElementJword, Trim(translations(j)))
                 Next
-                tsscou = Nothing
+                translations = Nothing
             End If
 
             '略語の記録
@@ -1446,21 +1441,21 @@ Public Class XmlDocument
             '出典の記録
 
             If Not record.Original = "" Then
-                isscou = Split(record.Original, "|")
-                For j = 0 To isscou.Length - 1
-                    xtw.WriteElementString(ElementOriginal, Trim(isscou(j)))
+                pieces = Split(record.Original, "|")
+                For j = 0 To pieces.Length - 1
+                    xtw.WriteElementString(ElementOriginal, Trim(pieces(j)))
                 Next
-                isscou = Nothing
+                pieces = Nothing
             End If
 
             ''分類の記録
 
             If Not record.TermClass = "" Then
-                isscou = Split(record.TermClass, "|")
-                For j = 0 To isscou.Length - 1
-                    xtw.WriteElementString(ElementClass, Trim(isscou(j)))
+                pieces = Split(record.TermClass, "|")
+                For j = 0 To pieces.Length - 1
+                    xtw.WriteElementString(ElementClass, Trim(pieces(j)))
                 Next
-                isscou = Nothing
+                pieces = Nothing
             End If
 
             ''用例の記録
