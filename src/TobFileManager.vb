@@ -392,12 +392,12 @@ Public Class TobFileManager
 
 		On Error GoTo L0
 		m_Open = False
-		m_Status = 0
+		m_Status = TobError.normal
 		m_Path = path
 		FileName = m_Path
 		FileNumber = FreeFile()
 		If Dir(m_Path, FileAttribute.Normal) = "" Then
-			m_Status = 1
+			m_Status = TobError.FileNotExist
 			Return m_Status
 		End If
 		TobFs = New FileStream(path, FileMode.Open, FileAccess.Read)
@@ -411,7 +411,7 @@ Public Class TobFileManager
 		'check label ID
 		If MyLabelHD0.ID <> TobLabelHDR0 Then
 			TobFs.Close()
-			m_Status = 4
+			m_Status = TobError.FileNotTob
 			Return m_Status
 		End If
 
@@ -425,7 +425,7 @@ Public Class TobFileManager
 		End If
 		If InStr(1, TobFormatAcceptable, m_tobtype) <= 0 Then
 			TobFs.Close()
-			m_Status = 2
+			m_Status = TobError.FileNotSuported
 			Return m_Status
 		Else
 			If slashidx > 0 AndAlso strlen - slashidx > 1 Then
@@ -435,7 +435,7 @@ Public Class TobFileManager
 			End If
 			If InStr(1, TwhFormatAcceptable, m_termtype) <= 0 Then
 				TobFs.Close()
-				m_Status = 3
+				m_Status = TobError.EntryNotSuported
 				Return m_Status
 			End If
 		End If
@@ -480,7 +480,7 @@ Public Class TobFileManager
 			OrElse CLng(MyLabelHD0.IndexPointerAddress) < 0 _
 			OrElse CLng(MyLabelHD0.IndexPointerAddress) + CLng(MyLabelHD0.NumKeyTable) * 4 > tobLength Then
 			TobFs.Close()
-			m_Status = 6
+			m_Status = TobError.FileNotOpened
 			Return m_Status
 		End If
 
@@ -532,9 +532,9 @@ Public Class TobFileManager
 L0:
 		If TobFs IsNot Nothing Then TobFs.Close()
 		If Err.Number = 75 Then ' path not found
-			m_Status = 5
+			m_Status = TobError.PathIllegal
 		Else
-			m_Status = 6
+			m_Status = TobError.FileNotOpened
 		End If
 		Return m_Status
 	End Function
@@ -696,8 +696,8 @@ L0:
 	End Sub
 
 	Public Sub gRelease()
-		If m_Status = 0 Then TobFs.Close()     '  Close File
-		If m_Status = 0 Then m_Status = 6
+		If m_Status = TobError.normal Then TobFs.Close()     '  Close File
+		If m_Status = TobError.normal Then m_Status = TobError.FileNotOpened
 	End Sub
 
 	Public Sub gKill()

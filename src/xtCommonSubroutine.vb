@@ -63,17 +63,17 @@ Partial Public Class xtCommonSubroutine
         Dim msg As String = ""
         ' Codes outside 1 to 6 fall through and return an empty message.
         Select Case s
-            Case 1    '--- 指定ファイルがみつからない
+            Case TobError.FileNotExist    '--- 指定ファイルがみつからない
                 msg = "指定の場所にファイルが存在しません。"
-            Case 2    '--- サポートされていないバージョン
+            Case TobError.FileNotSuported    '--- サポートされていないバージョン
                 msg = "このTOBファイルの形式はサポートされていません。"
-            Case 3    '--- 未知の項目
+            Case TobError.EntryNotSuported    '--- 未知の項目
                 msg = "このTOBファイルにはサポートされていない訳語エントリが含まれています。"
-            Case 4    '--- TOBファイルではない
+            Case TobError.FileNotTob    '--- TOBファイルではない
                 msg = "TOBファイルではありません。"
-            Case 5     '--- 無効なパス
+            Case TobError.PathIllegal     '--- 無効なパス
                 msg = "パスが無効であるためオープンできません。"
-            Case 6    '--- メモリーエラー 
+            Case TobError.FileNotOpened    '--- メモリーエラー 
                 msg = "TOBとしてオープンできません。"
         End Select
         Return msg
