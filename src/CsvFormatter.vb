@@ -78,7 +78,7 @@ Public Class CsvFormatter
                             ' Mid is 1-based, so i + 2 reads the character after position i. A
                             ' doubled quote adds one quote and skips the second, while any other
                             ' character, or "" past the end, closes the quote.
-                            If CStr(Mid(strConverted, i + 2, 1)) = CStr(quotation_char) Then
+                            If Mid(strConverted, i + 2, 1) = CStr(quotation_char) Then
                                 strunpack(nPieces - 1) = strunpack(nPieces - 1) & strpiece
                                 i = i + 1
                             Else
